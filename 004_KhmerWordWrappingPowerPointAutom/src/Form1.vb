@@ -1,0 +1,402 @@
+Imports PLCErrorWordDetector
+Imports System.IO
+
+''' <summary>
+''' The form does all its work from Load and then ends the process, so it never waits for user
+''' input. The designer leaves it disabled and borderless.
+''' </summary>
+Public Class Form1
+
+    ' ----------------------------------------------------------------------------------------------------------
+    'Description: This automatic word wrapping program will check and insert zero-width space into a text.
+    '             The wordwrapping word is based on Unicode Standards.
+    'Language   : Visual Basic .Net (VB.Net)
+    '---------------------------------------------------------------------------------------------------------- 
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+    Private ppapp As PowerPoint.Application
+    Private pppresent As PowerPoint.Presentation
+    Private slide As PowerPoint.Slide
+    Private shape As PowerPoint.Shape
+    Dim i, j As Integer
+    Private worddetector As ErrorWordDetector
+    Private algoMMA As Boolean
+    Private frmchecking As New Checking
+
+    '=====================================================================================================================
+    ' Function : getDataFromPP()
+    ' Purpose  : To collect the information from PowerPoint.
+    '=====================================================================================================================
+    Private Sub getDataFromPP()
+        Try
+            If ppapp.ActivePresentation.Slides.Count > 0 Then
+                For Each slide In ppapp.ActivePresentation.Slides
+                    If slide.Shapes.Count > 0 Then
+                        For Each shape In slide.Shapes
+                            Dim IntLenofSent As Integer
+                            Dim addobj As String
+                            With shape
+                                addobj = .Name.ToString
+                                ' The shape kind is taken from the first four letters of its name,
+                                ' so a renamed shape is routed by its new name. A name shorter
+                                ' than four characters makes Substring throw, which ends the whole
+                                ' run.
+                                Select Case addobj.Substring(0, 4)
+                                    Case "Grou"
+                                        If .HasTable Then
+                                            getTableData(shape, addobj)
+                                            Dim str As String = ""
+                                            IntLenofSent = 0
+                                            ' Table cells are rewritten by getTableData, and the
+                                            ' count of zero makes the loop after the label do
+                                            ' nothing for this shape.
+                                            GoTo jump
+                                        Else
+                                            ' For a group, the loop below counts group items; for
+                                            ' a text shape it counts sentences.
+                                            IntLenofSent = .GroupItems.Count
+                                        End If
+                                    Case "Text", "Oval", "Rect", "Auto"
+                                        If .HasTextFrame = Microsoft.Office.Core.MsoTriState.msoTrue Then
+                                            IntLenofSent = .TextFrame.TextRange.Sentences.Count
+                                        End If
+                                    Case Else
+                                        Dim str As String = ""
+                                        IntLenofSent = 0
+                                End Select
+                            jump:
+                                If IntLenofSent > 0 Then
+                                    slide.Select()
+                                    shape.Select()
+                                    For index As Integer = 1 To IntLenofSent
+                                        Dim str As String = ""
+                                        Select Case addobj.Substring(0, 4)
+                                            Case "Grou"
+                                                Dim tmp As String = .GroupItems(index).Name.ToString
+                                                If tmp.Substring(0, 4) = "Text" Or tmp.Substring(0, 4) = "Oval" Or tmp.Substring(0, 4) = "Rect" Or tmp.Substring(0, 4) = "Auto" Then
+                                                    str = .GroupItems.Item(index).TextFrame.TextRange.Text
+                                                Else
+                                                    str = ""
+                                                End If
+                                            Case "Text", "Oval", "Rect", "Auto"
+                                                str = .TextFrame.TextRange.Sentences.Item(index).Text
+                                            Case Else
+                                                str = ""
+                                        End Select
+                                        If Not str = "" Then
+                                            ' Marks left by an earlier run are stripped before
+                                            ' segmenting, so running the tool again on the same
+                                            ' slides does not stack extra marks.
+                                            generateWordWrap(shape, ClearZeroSpace(str), addobj, index)
+                                        End If
+                                        str = ""
+                                    Next
+                                End If
+                                IntLenofSent = 0
+                            End With
+                        Next
+                    End If
+                Next
+            Else
+                MsgBox("There is no slide in PowerPoint presentation." + vbCrLf + "Please add some slides and try again!", MsgBoxStyle.Information, "Word Wrapping Tool")
+                End
+            End If
+        Catch ex As Exception
+            ' Any error stops the process here. Shapes after the failing one are left untouched,
+            ' while edits already made stay in the presentation.
+            MsgBox(ex.Message + vbCrLf + "Exception Source : " + ex.Source, MsgBoxStyle.Critical, "Word Wrapping Tool")
+            End
+        End Try
+    End Sub
+
+    '=====================================================================================================================
+    ' Name : generateWordWrap()
+    ' Purpose : To insert zero-width space into a sentence of text or a cell of a table
+    ' Arguments : 
+    '        shape (PowerPoint.Shape) : PPT Shape
+    '        str (String) : Text of each sentence or each cell of a table
+    '        add (String) : Text's shape name
+    '        index (Integer) : Index of a sentence or a cell
+    '        IndexofRow (Integer) : Index of a row
+    '        IndexofColumn (Integer) : Index of a column
+    'Function Return : None
+    '=====================================================================================================================
+    Private Sub generateWordWrap(ByVal shape As PowerPoint.Shape, ByVal str As String, ByVal add As String, Optional ByVal index As Integer = 0, Optional ByRef IndexofRow As Integer = 1, Optional ByRef IndexofColumn As Integer = 1, Optional ByVal HasTable As Boolean = False)
+        Try
+            Dim newstr As String = ""
+            Dim objColSentences As Collection
+            objColSentences = worddetector.getBestSegmentation(str, KhDictionary.Word700, SEG_METHOD.Default)
+            For sentOffset As Integer = 1 To objColSentences.Count
+                Dim wordSeg As SegWord = CType(objColSentences(sentOffset), SegWord)
+                Dim word As String = wordSeg.Word
+                ' When the next segment is a space, one of the listed punctuation marks or vbCr,
+                ' it is glued to the current word with no break mark between them, and the loop
+                ' skips it. For example, the segments "X", ",", "Y" give "X," then "Y" plus a
+                ' mark.
+                If (sentOffset < objColSentences.Count) Then
+                    wordSeg = CType(objColSentences(sentOffset + 1), SegWord)
+                    Dim word1 As String = wordSeg.Word
+                    If (word1 = " ") Then
+                        newstr = newstr & word & " "
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = ":") Then
+                        newstr = newstr & word & ":"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = ";") Then
+                        newstr = newstr & word & ";"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = "'") Then
+                        newstr = newstr & word & "'"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = "\") Then
+                        newstr = newstr & word & "\"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = ",") Then
+                        newstr = newstr & word & ","
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = ".") Then
+                        newstr = newstr & word & "."
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = "?") Then
+                        newstr = newstr & word & "?"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = "!") Then
+                        newstr = newstr & word & "!"
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    ElseIf (word1 = vbCr) Then
+                        newstr = newstr & word & vbCr
+                        sentOffset = sentOffset + 1
+                        Continue For
+                    End If
+                End If
+                ' A lone space gets no mark, because a line can already wrap at a space.
+                If (word <> " ") Then
+                    newstr = newstr & word & ChrW(8203)
+                Else
+                    newstr = newstr & word
+                End If
+            Next
+
+            With shape
+                Select Case add.Substring(0, 4)
+                    Case "Grou"
+                        If HasTable Then
+                            ' Substring drops the last character of newstr, whatever it is. It is
+                            ' the break mark only when the final segment went through the plain
+                            ' branch below and was not a space. newstr must be non-empty, or
+                            ' Substring throws.
+                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences.Item(index).Text = newstr.Substring(0, newstr.Length - 1)
+                        Else
+                            .GroupItems(index).TextFrame.TextRange.Text = newstr
+                        End If
+                    Case "Text", "Oval", "Rect", "Auto"
+                        ' The same one-character trim applies here. The group-item branch above
+                        ' writes newstr untrimmed, mark included.
+                        .TextFrame.TextRange.Sentences.Item(index).Text = newstr.Substring(0, newstr.Length - 1)
+                End Select
+            End With
+        Catch ex As Exception
+            ' Only the message is passed up. The outer handler reports it, and ex.Source there
+            ' refers to this rethrow.
+            Throw New Exception(ex.Message)
+        End Try
+    End Sub
+
+    '=====================================================================================================================
+    ' Name : getTableData()
+    ' Purpose : To pickup the data of the table from PowerPoint
+    ' Arguments : 
+    '        shape (PowerPoint.Shape) : PPT Shape
+    '        add (String) : Table's shape name
+    'Function Return : None
+    '=====================================================================================================================
+    Private Sub getTableData(ByVal shape As PowerPoint.Shape, ByVal add As String)
+        Try
+            Dim str As String
+            Dim col, row, subrow As Integer
+            With shape
+                For row = 1 To .Table.Rows.Count
+                    For col = 1 To .Table.Columns.Count
+                        ' Each sentence of each cell is rewritten separately, and cells with no
+                        ' sentences are skipped.
+                        If .Table.Cell(row, col).Shape.TextFrame.TextRange.Sentences.Count > 0 Then
+                            For subrow = 1 To .Table.Cell(row, col).Shape.TextFrame.TextRange.Sentences.Count
+                                str = .Table.Cell(row, col).Shape.TextFrame.TextRange.Sentences.Item(subrow).Text
+                                If Not str = "" Then
+                                    generateWordWrap(shape, ClearZeroSpace(str), add, subrow, row, col, True)
+                                End If
+                            Next
+                        End If
+                    Next
+                Next
+            End With
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+    End Sub
+
+    '=====================================================================================================================
+    ' Name : ClearZeroSpace()
+    ' Purpose : To remove zero-width space character
+    ' Arguments : 
+    '        str (String) : Text
+    'Function Return : Text without zero-width space
+    '=====================================================================================================================
+    Function ClearZeroSpace(ByRef str As String) As String
+        Try
+            Dim tmpStr As String
+            Dim result As String
+            If str <> "" Then
+                ' When the text holds no mark, it is returned unchanged. Otherwise the pieces are
+                ' joined, so "ab", mark, "cd" becomes "abcd".
+                Dim ResultArray As String() = str.Split(ChrW(8203))
+                If ResultArray.Length > 1 Then
+                    ' This loop uses the class field i as its counter.
+                    For i = 0 To ResultArray.Length - 1
+                        tmpStr = tmpStr & ResultArray(i)
+                    Next
+                Else
+                    Return str
+                End If
+            End If
+            result = tmpStr
+            Return result
+        Catch ex As Exception
+            Throw New Exception(ex.Message)
+        End Try
+    End Function
+
+    Private Sub initial()
+        Try
+            ppapp = New PowerPoint.Application
+            ' If no presentation is open, ActivePresentation raises and the same "not found"
+            ' message is shown before the process ends.
+            pppresent = ppapp.ActivePresentation
+        Catch ex As Exception
+            ppapp = Nothing
+            MsgBox("Microsoft PowerPoint Application not found!", MsgBoxStyle.Critical, "Word Wrapping Tool")
+            End
+        End Try
+    End Sub
+
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        initial()
+        Try
+            Dim path As String
+            path = Directory.GetCurrentDirectory()
+            frmchecking.Show()
+            ' This lets the checking form paint before the long run blocks the UI thread.
+            Application.DoEvents()
+            ' getAlgorithm returning True selects MMAModel. A missing header, a missing file or
+            ' any read error also yields True.
+            algoMMA = getAlgorithm(path + "\Preference\AlgoSetting.dat")
+            If algoMMA = False Then
+                worddetector = New WordBigramModel()
+            Else
+                worddetector = New MMAModel(KhDictionary.Word700)
+            End If
+            getDataFromPP()
+            frmchecking.Close()
+            MsgBox("The process has been successfully completed.", MsgBoxStyle.Information, "Word Wrapping Tool")
+            End
+        Catch ex As Exception
+            MsgBox(ex.Message + vbCrLf + "Exception Source : " + ex.Source, MsgBoxStyle.Critical, "Word Wrapping Tool")
+            End
+        End Try
+    End Sub
+
+
+    '=====================================================================================================================
+    ' Name: getAlgorithm
+    ' Description: Used to get which algorithm to use
+    ' Parameters: fileName (filename to be opened)
+    ' Returns: algoMMA (Boolean value), false use UWC, true use MMA
+    '=====================================================================================================================
+    Private Function getAlgorithm(ByVal filename As String) As Boolean
+        Dim stringVal As String = ""
+        Dim flag As Boolean = False
+        Dim result As String = ""
+
+        Try
+            If (checkHeader(filename) = True) Then
+                ' The file is opened a second time here; checkHeader has already read it through
+                ' once.
+                Dim mySR As StreamReader = File.OpenText(filename)
+                stringVal = ""
+                Do
+                    stringVal = mySR.ReadLine
+                    ' AndAlso keeps Substring from running on an empty line. In VB a Nothing line
+                    ' also compares equal to "", so it is skipped. The first non-empty line not
+                    ' starting with "#" becomes the setting.
+                    If stringVal <> "" AndAlso stringVal.Substring(0, 1) <> "#" Then
+                        result = stringVal
+                    End If
+                Loop While Not stringVal Is Nothing And result = ""
+                mySR.Close()
+
+                ' Only a setting of exactly "0" selects MMA. Any other value selects the bigram
+                ' model.
+                If (result <> "0") Then
+                    flag = False
+                Else
+                    flag = True
+                End If
+            Else
+                flag = True
+            End If
+        Catch ex As Exception
+            flag = True
+        End Try
+        Return flag
+    End Function
+
+    '=====================================================================================================================
+    ' Name: checkHeader
+    ' Description: Used to check whether header is exist
+    ' Calling functions: getAlgorithm
+    ' Parameters: fileName (filename to be opened)
+    ' Returns: true/false (Boolean value)
+    '=====================================================================================================================
+    Function checkHeader(ByVal fileName As String) As Boolean
+        Dim stringVal As String = ""
+        Try
+            Dim mySR As StreamReader = File.OpenText(fileName)
+            Do
+                stringVal = mySR.ReadLine
+                ' The header line may appear anywhere in the file and is compared after trimming.
+                If stringVal <> Nothing AndAlso stringVal <> "" AndAlso stringVal.Trim = "# Author : PAN Localization Cambodia" Then
+                    Exit Do
+                End If
+            Loop While (Not stringVal Is Nothing)
+
+            If stringVal <> Nothing AndAlso stringVal <> "" AndAlso stringVal.Trim = "# Author : PAN Localization Cambodia" Then
+                Return True
+            Else
+                Return False
+            End If
+        Catch ex As Exception
+            ' A missing or unreadable file raises here, and getAlgorithm's handler turns that into
+            ' True.
+            Throw New Exception(ex.Message)
+        End Try
+    End Function
+
+End Class
