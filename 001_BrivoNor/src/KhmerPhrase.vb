@@ -197,14 +197,14 @@ Partial Public Class KhmerPhrase
                     If wRNG.Hyperlinks.Count > 0 Then
                         For Each KHyper As Microsoft.Office.Interop.Word.Hyperlink In wRNG.Hyperlinks
                             If KHyper.TextToDisplay.Length > 0 Then
-                                Dim ReplaceTextLen As Integer = Math.Abs(structStringRange.Text.Length - KHyper.TextToDisplay.Length)
+                                Dim ReplaceTextLen As Integer = Math.Abs(If(structStringRange.Text, KHyper.TextToDisplay).Length - KHyper.TextToDisplay.Length)
                                 GetHyperlinkINRange(KHyper, PType)
                                 structStringRange.Text = KHyper.TextToDisplay
                                 wRNG.SetRange(KHyper.Range.Start, KHyper.Range.End + ReplaceTextLen)
                                 BaseStrRange.StartRange = KHyper.Range.End + ReplaceTextLen
                                 ' The limit moves by the change in display-text length. For
                                 ' example, 5 characters replaced by 8 moves it by +3.
-                                BaseStrRange.Endrange = BaseStrRange.Endrange + (KHyper.TextToDisplay.Length - varPhraseText.Length)
+                                BaseStrRange.Endrange = BaseStrRange.Endrange + (KHyper.TextToDisplay.Length - If(varPhraseText, KHyper.TextToDisplay).Length)
                                 structStringRange = Nothing
                                 varReplaceText = Nothing
                             End If

@@ -82,14 +82,14 @@ Public Class Form1
             If (wapp.Selection.Range.End() - wapp.Selection.Range.Start()) > 0 Then
 
                 NormalizeZeroSpace(wapp.Selection.Range())
-                objword.GetKhmerPhrase(wapp.Selection.Range(), KhmerPhrase.PhraseType.GetSelection, "")
+                objword.GetKhmerPhrase(wapp.Selection.Range(), KhmerPhrase.PhraseType.KhmerUnicode, "")
             Else
                 ' Existing U+200B are cleared first so that a second run does not add them twice.
                 NormalizeZeroSpace(wdoc.Range)
-                objword.AccessShape(KhmerPhrase.PhraseType.GetSelection)
+                objword.AccessShape(KhmerPhrase.PhraseType.KhmerUnicode)
 
                 For i = 1 To wdoc.Paragraphs.Count
-                    objword.GetKhmerPhrase(wdoc.Paragraphs(i).Range, KhmerPhrase.PhraseType.GetSelection, "")
+                    objword.GetKhmerPhrase(wdoc.Paragraphs(i).Range, KhmerPhrase.PhraseType.KhmerUnicode, "")
                 Next
             End If
 
