@@ -199,18 +199,16 @@ Public Class Form1
                 Select Case add.Substring(0, 4)
                     Case "Grou"
                         If HasTable Then
-                            ' Substring drops the last character of newstr, whatever it is. It is
-                            ' the break mark only when the final segment went through the plain
-                            ' branch below and was not a space. newstr must be non-empty, or
-                            ' Substring throws.
-                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences.Item(index).Text = newstr.Substring(0, newstr.Length - 1)
+                            ' A break mark after the last word is dropped; a final ".", "?" or
+                            ' "!" stays.
+                            .Table.Cell(IndexofRow, IndexofColumn).Shape.TextFrame.TextRange.Sentences.Item(index).Text = newstr.TrimEnd(ChrW(8203))
                         Else
                             .GroupItems(index).TextFrame.TextRange.Text = newstr
                         End If
                     Case "Text", "Oval", "Rect", "Auto"
-                        ' The same one-character trim applies here. The group-item branch above
+                        ' The same trim of a final mark applies here. The group-item branch above
                         ' writes newstr untrimmed, mark included.
-                        .TextFrame.TextRange.Sentences.Item(index).Text = newstr.Substring(0, newstr.Length - 1)
+                        .TextFrame.TextRange.Sentences.Item(index).Text = newstr.TrimEnd(ChrW(8203))
                 End Select
             End With
         Catch ex As Exception

@@ -53,35 +53,14 @@ Namespace Microsoft.Office.Interop.Word
         End Property
     End Class
 
-    ''' <summary>A collection of Word's kind: counted, enumerated, and indexed from 1.</summary>
-    Public Class WordCollection(Of T)
-        Implements IEnumerable(Of T)
-        Friend ReadOnly List As New List(Of T)
+    ''' <summary>A collection of things that belong to one document.</summary>
+    Public Class DocumentCollection(Of T)
+        Inherits OfficeCollection(Of T)
         Friend Document As Document
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal Index As Integer) As T
-            Get
-                Return List(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
-            Return List.ToList().GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class Documents
-        Inherits WordCollection(Of Document)
+        Inherits OfficeCollection(Of Document)
         Private ReadOnly App As Application
 
         Friend Sub New(ByVal app As Application)
@@ -203,7 +182,7 @@ Namespace Microsoft.Office.Interop.Word
         Public ReadOnly Property Hyperlinks As New Hyperlinks With {.Document = Me}
         Public ReadOnly Property Footnotes As New Notes With {.Document = Me}
         Public ReadOnly Property Endnotes As New Notes With {.Document = Me}
-        Public ReadOnly Property Sections As New WordCollection(Of Section)
+        Public ReadOnly Property Sections As New OfficeCollection(Of Section)
 
         Friend Sub New()
             Main = New Story(Me, vbCr)
@@ -335,9 +314,9 @@ Namespace Microsoft.Office.Interop.Word
         End Function
 
         ''' <summary>The whole words that this range touches.</summary>
-        Public ReadOnly Property Words As WordCollection(Of Range)
+        Public ReadOnly Property Words As OfficeCollection(Of Range)
             Get
-                Dim found As New WordCollection(Of Range)
+                Dim found As New OfficeCollection(Of Range)
                 Dim bounds As List(Of Integer) = Story.WordBounds()
                 For i As Integer = 0 To bounds.Count - 2
                     Dim word As New Range(Story, bounds(i), bounds(i + 1))
@@ -347,7 +326,7 @@ Namespace Microsoft.Office.Interop.Word
             End Get
         End Property
 
-        Private Function Anchored(Of T, C As {WordCollection(Of T), New})(ByVal all As WordCollection(Of T), ByVal anchor As Func(Of T, Range)) As C
+        Private Function Anchored(Of T, C As {DocumentCollection(Of T), New})(ByVal all As DocumentCollection(Of T), ByVal anchor As Func(Of T, Range)) As C
             Dim found As New C With {.Document = all.Document}
             found.List.AddRange(all.List.Where(Function(x) Holds(anchor(x))))
             Return found
@@ -499,7 +478,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class Comments
-        Inherits WordCollection(Of Comment)
+        Inherits DocumentCollection(Of Comment)
 
         Public Function Add(ByVal Range As Range, Optional ByVal Text As Object = Nothing) As Comment
             Dim note As New Comment With {.Scope = New Range(Range.Story, Range.Start, Range.End), .Range = New Range(New Story(Document, If(Text, "")), 0, Len(If(Text, "")))}
@@ -515,7 +494,7 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>Footnotes or endnotes: each has a reference mark (ChrW(2)) in the text and a story of its own.</summary>
     Public Class Notes
-        Inherits WordCollection(Of Note)
+        Inherits DocumentCollection(Of Note)
 
         Public Function Add(ByVal Range As Range, Optional ByVal Reference As Object = Nothing, Optional ByVal Text As Object = Nothing) As Note
             Range.Text = ChrW(2)
@@ -531,7 +510,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class Hyperlinks
-        Inherits WordCollection(Of Hyperlink)
+        Inherits DocumentCollection(Of Hyperlink)
 
         ''' <summary>Anchor is a range, whose text becomes TextToDisplay when given, a Shape or an InlineShape.</summary>
         Public Function Add(ByVal Anchor As Object, Optional ByVal Address As Object = Nothing, Optional ByVal SubAddress As Object = Nothing, Optional ByVal ScreenTip As Object = Nothing, Optional ByVal TextToDisplay As Object = Nothing) As Hyperlink
@@ -571,7 +550,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class Shapes
-        Inherits WordCollection(Of Shape)
+        Inherits DocumentCollection(Of Shape)
 
         Public Function AddTextbox(ByVal Orientation As MsoTextOrientation, ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal Height As Single, Optional ByVal Anchor As Object = Nothing) As Shape
             Dim box As Shape = Place(MsoShapeType.msoTextBox, Anchor)
@@ -603,10 +582,10 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class ShapeRange
-        Inherits WordCollection(Of Shape)
+        Inherits DocumentCollection(Of Shape)
 
         Public Function Group() As Shape
-            Dim whole As New Shape With {.Type = MsoShapeType.msoGroup, .Document = Document, .Anchor = List(0).Anchor, .GroupItems = New WordCollection(Of Shape), .Name = "Group " & (Document.Shapes.Count + 1)}
+            Dim whole As New Shape With {.Type = MsoShapeType.msoGroup, .Document = Document, .Anchor = List(0).Anchor, .GroupItems = New OfficeCollection(Of Shape), .Name = "Group " & (Document.Shapes.Count + 1)}
             whole.GroupItems.List.AddRange(List)
             Document.Shapes.List.RemoveAll(Function(s) List.Contains(s))
             Document.Shapes.List.Add(whole)
@@ -621,7 +600,7 @@ Namespace Microsoft.Office.Interop.Word
         Public Property Anchor As Range
         Public Property TextFrame As New TextFrame
         Public Property TextEffect As New TextEffectFormat
-        Public Property GroupItems As WordCollection(Of Shape)
+        Public Property GroupItems As OfficeCollection(Of Shape)
 
         ''' <summary>Puts the shape in the text at its anchor, as one character (ChrW(1)).</summary>
         Public Function ConvertToInlineShape() As InlineShape
@@ -651,7 +630,7 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class InlineShapes
-        Inherits WordCollection(Of InlineShape)
+        Inherits DocumentCollection(Of InlineShape)
     End Class
 
     Public Class InlineShape
