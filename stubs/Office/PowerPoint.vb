@@ -18,6 +18,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
     <ProgId("PowerPoint.Application")>
     Public Class Application
         Private ReadOnly Open As Presentation
+        Public ReadOnly Property CommandBars As New CommandBars("File", "Edit", "View", "Insert", "Format", "Tools", "Slide Show", "Window", "Help")
 
         Public Sub New()
             Dim path As String = Environment.GetEnvironmentVariable("STANDIN_POWERPOINT_PRESENTATION")

@@ -35,6 +35,7 @@ Namespace Microsoft.Office.Interop.Word
         Public Property Visible As Boolean
         Public ReadOnly Property Documents As New Documents(Me)
         Public ReadOnly Property Selection As New Selection
+        Public ReadOnly Property CommandBars As New CommandBars("File", "Edit", "View", "Insert", "Format", "Tools", "Table", "Window", "Help")
 
         Public Sub New()
             Dim path As String = Environment.GetEnvironmentVariable("STANDIN_WORD_DOCUMENT")

@@ -1,6 +1,9 @@
-' Stand-in for Visual Basic's GetObject, which fails for every class under Mono because there
-' are no running COM objects. A module of the global namespace is found before the imported
-' Microsoft.VisualBasic one, so the callers' GetObject calls stay as they are.
+' Stand-ins for members of Visual Basic's runtime that fail under Mono: GetObject, which has no
+' running COM objects to give, and Shell, which splits a command at its first space. A module of
+' the global namespace is found before the imported Microsoft.VisualBasic one, so the callers'
+' calls stay as they are.
+Imports System.IO
+
 Public Module RuntimeStandIns
     ''' <summary>
     ''' With no path, an instance of the class whose ProgId fits Class, made by CreateObject (which
@@ -9,5 +12,20 @@ Public Module RuntimeStandIns
     Public Function GetObject(Optional ByVal PathName As String = Nothing, Optional ByVal [Class] As String = Nothing) As Object
         If PathName = "" Then Return CreateObject([Class])
         Return Interaction.GetObject(PathName, [Class])
+    End Function
+
+    ''' <summary>
+    ''' Starts a program as Windows does: the program is the first prefix of the line ending at a
+    ''' space, or else the whole line, that names an existing file (backslashes are folder
+    ''' separators); the rest are its arguments. Gives the process id.
+    ''' </summary>
+    Public Function Shell(ByVal PathName As String, Optional ByVal Style As AppWinStyle = AppWinStyle.MinimizedFocus) As Integer
+        Dim line As String = PathName.Replace("\"c, Path.DirectorySeparatorChar)
+        For Each ending As Integer In Enumerable.Range(1, line.Length).Where(Function(i) i = line.Length OrElse line(i) = " "c)
+            If File.Exists(line.Substring(0, ending)) Then
+                Return Process.Start(line.Substring(0, ending), line.Substring(ending).Trim()).Id
+            End If
+        Next
+        Throw New FileNotFoundException("File not found.")
     End Function
 End Module
