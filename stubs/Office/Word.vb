@@ -311,7 +311,11 @@ Namespace Microsoft.Office.Interop.Word
         ''' counts as the character at its position.
         ''' </summary>
         Friend Function Holds(ByVal anchor As Range) As Boolean
-            Return anchor.Story Is Story AndAlso anchor.Start < Math.Max([End], Start + 1) AndAlso Math.Max(anchor.End, anchor.Start + 1) > Start
+            Return anchor.Story Is Story AndAlso Holds(anchor.Start, anchor.End)
+        End Function
+
+        Private Function Holds(ByVal first As Integer, ByVal last As Integer) As Boolean
+            Return first < Math.Max([End], Start + 1) AndAlso Math.Max(last, first + 1) > Start
         End Function
 
         ''' <summary>The whole words that this range touches.</summary>
@@ -320,8 +324,7 @@ Namespace Microsoft.Office.Interop.Word
                 Dim found As New OfficeCollection(Of Range)
                 Dim bounds As List(Of Integer) = Story.WordBounds()
                 For i As Integer = 0 To bounds.Count - 2
-                    Dim word As New Range(Story, bounds(i), bounds(i + 1))
-                    If Holds(word) Then found.List.Add(word)
+                    If Holds(bounds(i), bounds(i + 1)) Then found.List.Add(New Range(Story, bounds(i), bounds(i + 1)))
                 Next
                 Return found
             End Get
