@@ -20,7 +20,7 @@ Public Class PowerPointToolTests
                 Dim fields As Type = form.GetType()
                 fields.GetField("ppapp", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, New Microsoft.Office.Interop.PowerPoint.Application())
                 fields.GetField("worddetector", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, New PLCErrorWordDetector.WordBigramModel())
-                fields.GetMethod("getDataFromPP", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, Nothing)
+                Answered(Sub() fields.GetMethod("getDataFromPP", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, Nothing))
             Next
         Finally
             Environment.SetEnvironmentVariable("STANDIN_POWERPOINT_PRESENTATION", Nothing)
