@@ -518,7 +518,7 @@ Namespace Microsoft.Office.Interop.Word
 
         ''' <summary>Anchor is a range, whose text becomes TextToDisplay when given, a Shape or an InlineShape.</summary>
         Public Function Add(ByVal Anchor As Object, Optional ByVal Address As Object = Nothing, Optional ByVal SubAddress As Object = Nothing, Optional ByVal ScreenTip As Object = Nothing, Optional ByVal TextToDisplay As Object = Nothing) As Hyperlink
-            Dim link As New Hyperlink With {.Address = Address}
+            Dim link As New Hyperlink
             Dim target As Range
             If TypeOf Anchor Is Shape Then
                 link.Type = MsoHyperlinkType.msoHyperlinkShape
@@ -539,7 +539,6 @@ Namespace Microsoft.Office.Interop.Word
 
     Public Class Hyperlink
         Public Property Range As Range
-        Public Property Address As String
         Public Property Type As MsoHyperlinkType = MsoHyperlinkType.msoHyperlinkRange
         Public Property Shape As Object
 
@@ -564,7 +563,7 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Function AddTextEffect(ByVal PresetTextEffect As MsoPresetTextEffect, ByVal Text As String, ByVal FontName As String, ByVal FontSize As Single, ByVal FontBold As Integer, ByVal FontItalic As Integer, ByVal Left As Single, ByVal Top As Single, Optional ByVal Anchor As Object = Nothing) As Shape
             Dim art As Shape = Place(MsoShapeType.msoTextEffect, Anchor)
-            art.TextEffect = New TextEffectFormat With {.Text = Text, .FontName = FontName, .FontSize = FontSize}
+            art.TextEffect = New TextEffectFormat With {.Text = Text, .FontName = FontName}
             Return art
         End Function
 
@@ -630,7 +629,6 @@ Namespace Microsoft.Office.Interop.Word
     Public Class TextEffectFormat
         Public Property Text As String = ""
         Public Property FontName As String
-        Public Property FontSize As Single
     End Class
 
     Public Class InlineShapes
