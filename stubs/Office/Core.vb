@@ -7,6 +7,13 @@ Namespace Microsoft.Office.Core
         Implements IEnumerable(Of T)
         Friend ReadOnly List As New List(Of T)
 
+        Public Sub New()
+        End Sub
+
+        Friend Sub New(ByVal items As IEnumerable(Of T))
+            List.AddRange(items)
+        End Sub
+
         Public ReadOnly Property Count As Integer
             Get
                 Return List.Count

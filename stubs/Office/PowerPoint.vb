@@ -96,9 +96,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         Public ReadOnly Property GroupItems As OfficeCollection(Of Shape)
             Get
-                Dim items As New OfficeCollection(Of Shape)
-                items.List.AddRange(Element.Elements("shape").Select(Function(e) New Shape(Show, e)))
-                Return items
+                Return New OfficeCollection(Of Shape)(Element.Elements("shape").Select(Function(e) New Shape(Show, e)))
             End Get
         End Property
 
@@ -123,17 +121,13 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         Public ReadOnly Property Rows As OfficeCollection(Of Object)
             Get
-                Dim lines As New OfficeCollection(Of Object)
-                lines.List.AddRange(Grid)
-                Return lines
+                Return New OfficeCollection(Of Object)(Grid)
             End Get
         End Property
 
         Public ReadOnly Property Columns As OfficeCollection(Of Object)
             Get
-                Dim lines As New OfficeCollection(Of Object)
-                lines.List.AddRange(Grid.First())
-                Return lines
+                Return New OfficeCollection(Of Object)(Grid.First())
             End Get
         End Property
 
