@@ -90,7 +90,7 @@ Public Class WordToolsTests
         doc.Endnotes.Add(doc.Range(14, 14), , "ចុង")
         doc.Shapes.AddTextbox(Microsoft.Office.Core.MsoTextOrientation.msoTextOrientationHorizontal, 0, 0, 100, 50, doc.Range(0, 0)).TextFrame.TextRange.Text = "ប្រអប់"
         doc.Sections(1).Headers(WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text = "ក្បាល"
-        doc.Sections(1).Footers(WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text = "ជើង"
+        doc.Sections(1).Footers(WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text = "Page ជើង"
         Dim phrase As KhmerPhrase = Marker(doc, said)
         phrase.AccessHeaderFooter(KhmerPhrase.PhraseType.KhmerUnicode)
         ScanParagraphs(doc, phrase, KhmerPhrase.PhraseType.KhmerUnicode)
@@ -100,7 +100,7 @@ Public Class WordToolsTests
         Assert.Equal("(*លេខ*)", doc.Footnotes(1).Range.Text)
         Assert.Equal("(*ចុង*)", doc.Endnotes(1).Range.Text)
         Assert.Equal("(*ប្រអប់*)", doc.Shapes(1).TextFrame.TextRange.Text)
-        Assert.Equal("(*ជើង*)", doc.Sections(1).Footers(WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text)
+        Assert.Equal("Page (*ជើង*)", doc.Sections(1).Footers(WdHeaderFooterIndex.wdHeaderFooterPrimary).Range.Text)
     End Sub
 
     <Fact>

@@ -89,6 +89,11 @@ Namespace Microsoft.Office.Interop.Word
             Replace(0, 0, text, Nothing)
         End Sub
 
+        ''' <summary>A new range over the whole story, as Word gives at each read of a story's Range.</summary>
+        Friend Function Whole() As Range
+            Return New Range(Me, 0, Text.Length)
+        End Function
+
         Friend Sub Follow(ByVal r As Range)
             Ranges.Add(New WeakReference(Of Range)(r))
         End Sub
@@ -253,8 +258,8 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Sub New(ByVal doc As Document)
             For Each index As WdHeaderFooterIndex In [Enum].GetValues(GetType(WdHeaderFooterIndex))
-                Headers.Items(index) = New HeaderFooter With {.Range = New Range(New Story(doc, vbCr), 0, 1)}
-                Footers.Items(index) = New HeaderFooter With {.Range = New Range(New Story(doc, vbCr), 0, 1)}
+                Headers.Items(index) = New HeaderFooter With {.Story = New Story(doc, vbCr)}
+                Footers.Items(index) = New HeaderFooter With {.Story = New Story(doc, vbCr)}
             Next
         End Sub
     End Class
@@ -269,8 +274,15 @@ Namespace Microsoft.Office.Interop.Word
         End Property
     End Class
 
+    ''' <summary>A header or footer, and the base of comments and notes: a story of its own, whose Range covers it all at each read.</summary>
     Public Class HeaderFooter
-        Public Property Range As Range
+        Friend Story As Story
+
+        Public ReadOnly Property Range As Range
+            Get
+                Return Story.Whole()
+            End Get
+        End Property
     End Class
 
     Public Class Range
@@ -485,15 +497,15 @@ Namespace Microsoft.Office.Interop.Word
         Inherits DocumentCollection(Of Comment)
 
         Public Function Add(ByVal Range As Range, Optional ByVal Text As Object = Nothing) As Comment
-            Dim note As New Comment With {.Scope = New Range(Range.Story, Range.Start, Range.End), .Range = New Range(New Story(Document, If(Text, "")), 0, Len(If(Text, "")))}
+            Dim note As New Comment With {.Scope = New Range(Range.Story, Range.Start, Range.End), .Story = New Story(Document, If(Text, ""))}
             List.Add(note)
             Return note
         End Function
     End Class
 
     Public Class Comment
+        Inherits HeaderFooter
         Public Property Scope As Range
-        Public Property Range As Range
     End Class
 
     ''' <summary>Footnotes or endnotes: each has a reference mark (ChrW(2)) in the text and a story of its own.</summary>
@@ -502,15 +514,15 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Function Add(ByVal Range As Range, Optional ByVal Reference As Object = Nothing, Optional ByVal Text As Object = Nothing) As Note
             Range.Text = ChrW(2)
-            Dim note As New Note With {.Reference = New Range(Range.Story, Range.Start, Range.End), .Range = New Range(New Story(Document, If(Text, "")), 0, Len(If(Text, "")))}
+            Dim note As New Note With {.Reference = New Range(Range.Story, Range.Start, Range.End), .Story = New Story(Document, If(Text, ""))}
             List.Add(note)
             Return note
         End Function
     End Class
 
     Public Class Note
+        Inherits HeaderFooter
         Public Property Reference As Range
-        Public Property Range As Range
     End Class
 
     Public Class Hyperlinks
@@ -557,7 +569,7 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Function AddTextbox(ByVal Orientation As MsoTextOrientation, ByVal Left As Single, ByVal Top As Single, ByVal Width As Single, ByVal Height As Single, Optional ByVal Anchor As Object = Nothing) As Shape
             Dim box As Shape = Place(MsoShapeType.msoTextBox, Anchor)
-            box.TextFrame = New TextFrame With {.TextRange = New Range(New Story(Document, ""), 0, 0)}
+            box.TextFrame = New TextFrame With {.Story = New Story(Document, "")}
             Return box
         End Function
 
@@ -617,11 +629,17 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class TextFrame
-        Public Property TextRange As Range
+        Friend Story As Story
+
+        Public ReadOnly Property TextRange As Range
+            Get
+                Return Story?.Whole()
+            End Get
+        End Property
 
         Public ReadOnly Property HasText As Boolean
             Get
-                Return TextRange IsNot Nothing AndAlso TextRange.Story.Text.Length > 0
+                Return Story IsNot Nothing AndAlso Story.Text.Length > 0
             End Get
         End Property
     End Class
