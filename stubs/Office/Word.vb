@@ -311,8 +311,13 @@ Namespace Microsoft.Office.Interop.Word
         End Property
 
         Public Sub [Select]()
-            Story.Document.Application.Selection.Span = New Range(Story, Start, [End])
+            Story.Document.Application.Selection.Span = Duplicate()
         End Sub
+
+        ''' <summary>A new range over the same span, which follows the edits on its own.</summary>
+        Friend Function Duplicate() As Range
+            Return New Range(Story, Start, [End])
+        End Function
 
         Public ReadOnly Property Font As New Font(Me)
 
@@ -390,7 +395,7 @@ Namespace Microsoft.Office.Interop.Word
 
         Public ReadOnly Property Range As Range
             Get
-                Return New Range(Span.Story, Span.Start, Span.End)
+                Return Span.Duplicate()
             End Get
         End Property
     End Class
@@ -497,7 +502,7 @@ Namespace Microsoft.Office.Interop.Word
         Inherits DocumentCollection(Of Comment)
 
         Public Function Add(ByVal Range As Range, Optional ByVal Text As Object = Nothing) As Comment
-            Dim note As New Comment With {.Scope = New Range(Range.Story, Range.Start, Range.End), .Story = New Story(Document, If(Text, ""))}
+            Dim note As New Comment With {.Scope = Range.Duplicate(), .Story = New Story(Document, If(Text, ""))}
             List.Add(note)
             Return note
         End Function
@@ -514,7 +519,7 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Function Add(ByVal Range As Range, Optional ByVal Reference As Object = Nothing, Optional ByVal Text As Object = Nothing) As Note
             Range.Text = ChrW(2)
-            Dim note As New Note With {.Reference = New Range(Range.Story, Range.Start, Range.End), .Story = New Story(Document, If(Text, ""))}
+            Dim note As New Note With {.Reference = Range.Duplicate(), .Story = New Story(Document, If(Text, ""))}
             List.Add(note)
             Return note
         End Function
@@ -542,7 +547,7 @@ Namespace Microsoft.Office.Interop.Word
                 target = Anchor
             End If
             If link.Type <> MsoHyperlinkType.msoHyperlinkRange Then link.Shape = Anchor
-            link.Range = New Range(target.Story, target.Start, target.End)
+            link.Range = target.Duplicate()
             If TextToDisplay IsNot Nothing Then link.Range.Text = TextToDisplay
             List.Add(link)
             Return link
