@@ -481,14 +481,15 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Function Execute(Optional ByVal Replace As WdReplace = WdReplace.wdReplaceNone) As Boolean
             Dim found As Boolean = False
-            Dim at As Integer = Where.Story.Text.IndexOf(Text, Where.Start, If(MatchCase, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase))
+            Dim compare As StringComparison = If(MatchCase, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
+            Dim at As Integer = Where.Story.Text.IndexOf(Text, Where.Start, compare)
             Do While at >= 0 AndAlso at + Text.Length <= Where.End
                 found = True
                 If Replace = WdReplace.wdReplaceNone Then Exit Do
                 Dim hit As New Range(Where.Story, at, at + Text.Length)
                 hit.Text = Replacement.Text
                 If Replace = WdReplace.wdReplaceOne Then Exit Do
-                at = Where.Story.Text.IndexOf(Text, hit.End, If(MatchCase, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase))
+                at = Where.Story.Text.IndexOf(Text, hit.End, compare)
             Loop
             Return found
         End Function
