@@ -43,7 +43,7 @@ Public Class AddInTests
             Process.Start("chmod", "+x """ & program & """").WaitForExit()
             Dim here As String = Environment.CurrentDirectory
             Dim app As Object = Connected(host, New Connect())
-            CType(app.CommandBars("Standard").FindControl(Tag:="Khmer Line Breaker"), CommandBarButton).Execute()
+            Assert.Empty(Answered(Sub() CType(app.CommandBars("Standard").FindControl(Tag:="Khmer Line Breaker"), CommandBarButton).Execute()))
             Assert.Equal(here, Environment.CurrentDirectory)
             Dim waited As Integer = 0
             Do Until File.Exists(program & ".ran") AndAlso New FileInfo(program & ".ran").Length > 0 OrElse waited > 100
@@ -63,8 +63,8 @@ Public Class AddInTests
         Dim app As New Microsoft.Office.Interop.Word.Application()
         Dim office As New MsOfficeControls(app)
         Dim menuBar As CommandBarControls = app.CommandBars("Menu Bar").Controls
-        Dim menu As CommandBarPopup = office.AddMenu("Help", "Khmer")
-        Dim first As CommandBarPopup = office.AddMenu(1, "Khmer")
+        Dim menu As CommandBarPopup = office.AddMenu("Help", "&Khmer Tools (TALRITEC)")
+        Dim first As CommandBarPopup = office.AddMenu(1, "&Khmer Tools (TALRITEC)")
         Assert.Equal({"&Khmer Tools (TALRITEC)", "File", "Edit", "View", "Insert", "Format", "Tools", "Table", "Window", "&Khmer Tools (TALRITEC)", "Help"}, Captions(menuBar))
         office.AddButtonInMenu(menu, "Wrap", "!<Action>")
         office.AddButtonInMenu(menu, "About")

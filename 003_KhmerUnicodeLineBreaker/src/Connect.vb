@@ -29,25 +29,37 @@ Public Class Connect
         ' the tool is looked up on that drive.
         RootPath = Environment.SystemDirectory.Split("\"c)(0)
         ' The working directory is switched to the tool's folder so the started program resolves
-        ' relative files there. It is set back afterwards so the host keeps its own. Shell returns
-        ' once the process starts, so restoring it at once does not affect the tool.
+        ' relative files there. It is set back afterwards so the host keeps its own, also when the
+        ' tool can't be started. Shell returns once the process starts, so restoring it at once does
+        ' not affect the tool. The tool's path is quoted, so it is taken whole and no shorter prefix
+        ' of it is started.
         OrigPath = Environment.CurrentDirectory
-        Environment.CurrentDirectory = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
-        path = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
-        Shell(path & "\PowerPointLineBreaker.exe", AppWinStyle.NormalFocus)
-        Environment.CurrentDirectory = OrigPath
+        Try
+            Environment.CurrentDirectory = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
+            path = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
+            Shell("""" & path & "\PowerPointLineBreaker.exe""", AppWinStyle.NormalFocus)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Khmer Line Breaker")
+        Finally
+            Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
     Private Sub BtnWrdBreaker_Click(ByVal Ctrl As Microsoft.Office.Core.CommandBarButton, ByRef CancelDefault As Boolean) Handles BtnWrdBreaker.Click
         ' Same steps as the presentation handler, but this starts the word-processor tool.
         RootPath = Environment.SystemDirectory.Split("\"c)(0)
         OrigPath = Environment.CurrentDirectory
-        Environment.CurrentDirectory = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
-        path = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
+        Try
+            Environment.CurrentDirectory = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
+            path = RootPath & "\Program Files\TALRITEC Software\Khmer Unicode Line Breaker"
 
 
-        Shell(path & "\wordLineBreaker.exe", AppWinStyle.NormalFocus)
-        Environment.CurrentDirectory = OrigPath
+            Shell("""" & path & "\wordLineBreaker.exe""", AppWinStyle.NormalFocus)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Khmer Line Breaker")
+        Finally
+            Environment.CurrentDirectory = OrigPath
+        End Try
     End Sub
 
 

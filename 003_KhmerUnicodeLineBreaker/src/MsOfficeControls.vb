@@ -42,7 +42,7 @@ Public Class MsOfficeControls
         ' that menu.
         ret = ObjApp.CommandBars("Menu Bar").Controls(AfterMenu).Index
         myctl = ObjApp.CommandBars("Menu Bar").Controls.Add(Office.MsoControlType.msoControlPopup, , , ret, True)
-        myctl.Caption = "&Khmer Tools (TALRITEC)"
+        myctl.Caption = ctlname
         myctl.Visible = True
         myctl.Tag = myctl.Caption
         Return myctl
@@ -52,7 +52,7 @@ Public Class MsOfficeControls
 
         Dim myctl As Office.CommandBarPopup
         myctl = ObjApp.CommandBars("Menu Bar").Controls.Add(Office.MsoControlType.msoControlPopup, , , AfterMenu, True)
-        myctl.Caption = "&Khmer Tools (TALRITEC)"
+        myctl.Caption = ctlname
         myctl.Visible = True
         myctl.Tag = myctl.Caption
         Return myctl

@@ -15,12 +15,17 @@ Public Module RuntimeStandIns
     End Function
 
     ''' <summary>
-    ''' Starts a program as Windows does: the program is the first prefix of the line ending at a
-    ''' space, or else the whole line, that names an existing file (backslashes are folder
-    ''' separators); the rest are its arguments. Gives the process id.
+    ''' Starts a program as Windows does: the program is the quoted path the line starts with, or
+    ''' else the first prefix of the line ending at a space, or else the whole line, that names an
+    ''' existing file (backslashes are folder separators); the rest are its arguments. Gives the
+    ''' process id.
     ''' </summary>
     Public Function Shell(ByVal PathName As String, Optional ByVal Style As AppWinStyle = AppWinStyle.MinimizedFocus) As Integer
         Dim line As String = PathName.Replace("\"c, Path.DirectorySeparatorChar)
+        If line.StartsWith("""") Then
+            Dim program As String = line.Substring(1).Split(""""c)(0)
+            If File.Exists(program) Then Return Process.Start(program, Mid(line, program.Length + 3).Trim()).Id
+        End If
         For Each ending As Integer In Enumerable.Range(1, line.Length).Where(Function(i) i = line.Length OrElse line(i) = " "c)
             If File.Exists(line.Substring(0, ending)) Then
                 Return Process.Start(line.Substring(0, ending), line.Substring(ending).Trim()).Id
