@@ -122,13 +122,20 @@ Public Class WordToolsTests
     <Fact>
     Public Sub HyperlinkDisplayTextIsOnePhraseAndLatinOnesPassWithoutError()
         Dim said As New List(Of String)
-        Dim doc As Document = NewDocument("Visit site", "ក ភាសា")
+        Dim doc As Document = NewDocument("Visit site", "ក ភាសា", "មើល ភាសា ខ្មែរ នេះ")
         doc.Hyperlinks.Add(doc.Range(6, 10), "http://localhost/", , , "site")
         doc.Hyperlinks.Add(doc.Range(13, 17), "http://localhost/km")
+        doc.Hyperlinks.Add(doc.Range(22, 32), "http://localhost/km")
         ScanParagraphs(doc, Marker(doc, said), KhmerPhrase.PhraseType.KhmerUnicode)
-        Assert.Equal({"site", "ក", "ភាសា"}, said)
+        Assert.Equal({"site", "ក", "ភាសា", "មើល", "ភាសា ខ្មែរ", "នេះ"}, said)
         Assert.Equal("(*ភាសា*)", doc.Hyperlinks(2).TextToDisplay)
-        Assert.Equal("Visit (*site*) " & vbCr & "(*ក*) (*ភាសា*) " & vbCr, doc.Range.Text)
+        Assert.Equal("Visit (*site*) " & vbCr & "(*ក*) (*ភាសា*) " & vbCr & "(*មើល*) (*ភាសា ខ្មែរ*) (*នេះ*)" & vbCr, doc.Range.Text)
+        Dim legacy As Document = NewDocument("kMBuCa site kMBuCa")
+        legacy.Range(0, 6).Font.Name = "Limon S1"
+        legacy.Range(12, 18).Font.Name = "Limon S1"
+        legacy.Hyperlinks.Add(legacy.Range(7, 11), "http://localhost/")
+        ScanParagraphs(legacy, Marker(legacy, said), KhmerPhrase.PhraseType.KhmerASCII)
+        Assert.Equal("(*kMBuCa*) site (*kMBuCa*)" & vbCr, legacy.Range.Text)
     End Sub
 
     <Fact>

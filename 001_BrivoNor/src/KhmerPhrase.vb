@@ -25,7 +25,7 @@ Partial Public Class KhmerPhrase
         Dim Text As String
         Dim Range As Range
         Dim FontName As String
-        Dim FontSize As Integer
+        Dim FontSize As Single
     End Structure
     Public WriteOnly Property ReplaceText() As String
         Set(ByVal Value As String)
@@ -115,7 +115,7 @@ Partial Public Class KhmerPhrase
                         structStringRange2.Range.Endrange = structStringRange2.Range.StartRange + 1
                     End If
                     structStringRange2.FontName = wRNG.Font.Name
-                    structStringRange2.FontSize = CInt(wRNG.Font.Size)
+                    structStringRange2.FontSize = wRNG.Font.Size
                     If OrgType <> "COMMENT" Then
                         ' tmpRange refers to the same Range object as Rng and wRNG, so this
                         ' SetRange also moves wRNG. The SetRange further down puts wRNG back on
@@ -197,14 +197,16 @@ Partial Public Class KhmerPhrase
                     If wRNG.Hyperlinks.Count > 0 Then
                         For Each KHyper As Microsoft.Office.Interop.Word.Hyperlink In wRNG.Hyperlinks
                             If KHyper.TextToDisplay.Length > 0 Then
-                                Dim ReplaceTextLen As Integer = Math.Abs(If(structStringRange.Text, KHyper.TextToDisplay).Length - KHyper.TextToDisplay.Length)
+                                ' The blanks of the current word after the hyperlink are skipped
+                                ' with it, and its length is taken before it may be replaced.
+                                Dim ReplaceTextLen As Integer = Math.Max(0, wRNG.End - KHyper.Range.End), DisplayTextLen As Integer = KHyper.TextToDisplay.Length
                                 GetHyperlinkINRange(KHyper, PType)
                                 structStringRange.Text = KHyper.TextToDisplay
                                 wRNG.SetRange(KHyper.Range.Start, KHyper.Range.End + ReplaceTextLen)
                                 BaseStrRange.StartRange = KHyper.Range.End + ReplaceTextLen
                                 ' The limit moves by the change in display-text length. For
                                 ' example, 5 characters replaced by 8 moves it by +3.
-                                BaseStrRange.Endrange = BaseStrRange.Endrange + (KHyper.TextToDisplay.Length - If(varPhraseText, KHyper.TextToDisplay).Length)
+                                BaseStrRange.Endrange = BaseStrRange.Endrange + (KHyper.TextToDisplay.Length - DisplayTextLen)
                                 structStringRange = Nothing
                                 varReplaceText = Nothing
                             End If
@@ -447,36 +449,36 @@ Partial Public Class KhmerPhrase
     Private Sub LoadFontList()
         ' This path is relative to the current working directory.
         Dim FileToOpen As String = "data\FontType.dat"
-        Dim InStream As New StreamReader(FileToOpen)
-        Dim strLine() As String = New String(2) {}
-        Dim oneLine As String
-        Dim i As Integer
-        HSFontList = New Hashtable()
-        i = 0
-        While InStream.Peek() >= 0
-            oneLine = InStream.ReadLine()
-            ' Each line has the form key=fontname=factor and must contain at least two '='. Blank
-            ' lines and lines starting with #, ; or ' are skipped. The key is trimmed, but the two
-            ' values are stored as written.
-            strLine = oneLine.Split("=".ToCharArray)
-            If Not IsNothing(strLine) Then
-                If strLine(0).Trim.Length > 0 Then
-                    Select Case CStr(strLine(0).Trim.Chars(0))
-                        Case "#", ";", "'"
-                        Case Else   'Contruct List
-                            ' For a duplicate key, the first entry wins.
-                            If Not HSFontList.ContainsKey(strLine(0).Trim) Then
-                                Dim tempAry() As String = New String(1) {}
-                                tempAry(0) = strLine(1)
-                                tempAry(1) = strLine(2)
-                                HSFontList.Add(strLine(0).Trim, tempAry)
-                                tempAry = Nothing
-                            End If
-                    End Select
+        Using InStream As New StreamReader(FileToOpen)
+            Dim strLine() As String = New String(2) {}
+            Dim oneLine As String
+            Dim i As Integer
+            HSFontList = New Hashtable()
+            i = 0
+            While InStream.Peek() >= 0
+                oneLine = InStream.ReadLine()
+                ' Each line has the form key=fontname=factor and must contain at least two '='. Blank
+                ' lines and lines starting with #, ; or ' are skipped. The key is trimmed, but the two
+                ' values are stored as written.
+                strLine = oneLine.Split("=".ToCharArray)
+                If Not IsNothing(strLine) Then
+                    If strLine(0).Trim.Length > 0 Then
+                        Select Case CStr(strLine(0).Trim.Chars(0))
+                            Case "#", ";", "'"
+                            Case Else   'Contruct List
+                                ' For a duplicate key, the first entry wins.
+                                If Not HSFontList.ContainsKey(strLine(0).Trim) Then
+                                    Dim tempAry() As String = New String(1) {}
+                                    tempAry(0) = strLine(1)
+                                    tempAry(1) = strLine(2)
+                                    HSFontList.Add(strLine(0).Trim, tempAry)
+                                    tempAry = Nothing
+                                End If
+                        End Select
+                    End If
                 End If
-            End If
-        End While
-        InStream.Close()
+            End While
+        End Using
     End Sub
     '=================================================================================================================================================================
 End Class

@@ -36,11 +36,12 @@ Module Module1
             Next
 
             MsgBox(DateDiff(DateInterval.Second, dt, Now))
-            sw.Close()
             obj = Nothing
             wapp = Nothing
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            sw.Close()
         End Try
     End Sub
 
