@@ -15,7 +15,11 @@ Public Class TextFileWrapperTests
     Public Sub WrapMarksTheWordsOfTheFile()
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
         File.WriteAllText(Path.Combine(folder, "in.txt"), "ខ្ញុំស្រលាញ់ភាសាខ្មែរ Hello, world" & vbCr)
+        Dim settings As String = Path.Combine(Directory.CreateDirectory("Preference").FullName, "AlgoSetting.dat")
+        File.WriteAllText(settings, "# Author : ElreRio" & vbLf & "0" & vbLf)
         Dim form = OpenWrapper(Path.Combine(folder, "in.txt"), Path.Combine(folder, "out.txt"))
+        File.Delete(settings)
+        Assert.IsType(Of PLCErrorWordDetector.MMAModel)(form.khmerworddetector)
         Dim said = Answered(Sub() CType(form.Controls("bntWraptext"), Button).PerformClick())
         form.Close()
         Dim z As String = ChrW(&H200B)

@@ -28,7 +28,6 @@ Public Class KhWordWrap
             Else
                 khmerworddetector = New MMAModel(KhDictionary.XPAN)
             End If
-            khmerworddetector = New WordBigramModel()
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & "Exception Source : " & ex.Source, MsgBoxStyle.Critical, "Wordwise Text Lab")
             End
@@ -87,6 +86,7 @@ Public Class KhWordWrap
                     End If
                 End If
             Loop Until textline Is Nothing
+            strReader.Close()
             If textline <> Nothing Then
                 If textline <> "" Then
                     If textline.Trim() = "# Author : ElreRio" Then
@@ -224,7 +224,8 @@ Public Class KhWordWrap
             words = fileReader.ReadToEnd
             content = words
             sr.Close()
-        Catch ex As Exception
+            fileReader.Close()
+        Catch ex As Exception When Not File.Exists(fileName)
             Throw (New Exception("The source file does not exist.."))
         End Try
         Return content
