@@ -58,10 +58,10 @@ Public Class WordToolsTests
 
     <Fact>
     Public Sub WordToolMarksTheWordsOfEachKhmerPhraseOnceOnly()
-        Dim doc As Document = NewDocument("ខ្ញុំស្រលាញ់ភាសាខ្មែរ Hello world", "សួស្តី" & Z & "ពិភពលោក")
+        Dim doc As Document = NewDocument("ខ្ញុំស្រលាញ់ភាសាខ្មែរ Hello world", "សួស្តី" & Z & "ពិភពលោក", "ឆ្នាំ២០២៦។")
         WrapWithForm(doc)
         WrapWithForm(doc)
-        Assert.Equal("ខ្ញុំ" & Z & "ស្រលាញ់" & Z & "ភាសាខ្មែរ Hello world" & vbCr & "សួស្តី" & Z & "ពិភពលោក" & vbCr, doc.Range.Text)
+        Assert.Equal("ខ្ញុំ" & Z & "ស្រលាញ់" & Z & "ភាសាខ្មែរ Hello world" & vbCr & "សួស្តី" & Z & "ពិភពលោក" & vbCr & "ឆ្នាំ២០២៦។" & vbCr, doc.Range.Text)
     End Sub
 
     <Fact>

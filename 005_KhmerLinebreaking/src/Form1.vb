@@ -161,6 +161,7 @@ Public Class Form1
                     End If
                 End If
             Loop Until strline Is Nothing
+            obstream.Close()
 
             If strline <> Nothing And strline <> "" Then
                 If strline.Trim() = "# Author : ElreRio" Then
@@ -186,7 +187,7 @@ Public Class Form1
                 .Text = ChrW(8203)
                 .Replacement.Text = ""
                 .Forward = True
-                .Wrap = Microsoft.Office.Interop.Word.WdFindWrap.wdFindContinue
+                .Wrap = Microsoft.Office.Interop.Word.WdFindWrap.wdFindStop
                 .Format = True
                 .MatchCase = False
                 .MatchWholeWord = False
@@ -217,8 +218,8 @@ Public Class Form1
     ''' <summary>
     ''' Joins segmented words with U+200B so Word can break lines between them, and the last word
     ''' never gets one. A word ending in a Khmer delimiter, digit, punctuation, space, symbol or
-    ''' control character first drops the last character built so far, so segments A, B, "." give A,
-    ''' U+200B, B, ".".
+    ''' control character first drops the U+200B built just before it, if there is one, so segments
+    ''' A, B, "." give A, U+200B, B, ".".
     ''' </summary>
     Private Function WrapPhrase(ByVal WordString As String) As String
         Dim strSentBreak As String = ""
@@ -240,7 +241,7 @@ Public Class Form1
                     Char.IsNumber(c) Or Char.IsPunctuation(c) Or Char.IsSeparator(c) Or _
                     Char.IsSymbol(c) Or Char.IsWhiteSpace(c) Then
 
-                        If strSentBreak.Length > 0 Then
+                        If strSentBreak.EndsWith(ChrW(8203), StringComparison.Ordinal) Then
                             strSentBreak = strSentBreak.Remove(strSentBreak.Length - 1) & w.Word
                         Else
                             strSentBreak = strSentBreak & w.Word
@@ -254,7 +255,7 @@ Public Class Form1
                     If isKhmerDelimiter(c) Or Char.IsControl(c) Or Char.IsDigit(c) Or _
                     Char.IsNumber(c) Or Char.IsPunctuation(c) Or Char.IsSeparator(c) Or _
                     Char.IsSymbol(c) Or Char.IsWhiteSpace(c) Then
-                        If strSentBreak.Length > 0 Then
+                        If strSentBreak.EndsWith(ChrW(8203), StringComparison.Ordinal) Then
                             strSentBreak = strSentBreak.Remove(strSentBreak.Length - 1) & w.Word
                         Else
                             strSentBreak = strSentBreak & w.Word
