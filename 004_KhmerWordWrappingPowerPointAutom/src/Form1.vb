@@ -48,9 +48,8 @@ Public Class Form1
                                 addobj = .Name.ToString
                                 ' The shape kind is taken from the first four letters of its name,
                                 ' so a renamed shape is routed by its new name. A name shorter
-                                ' than four characters makes Substring throw, which ends the whole
-                                ' run.
-                                Select Case addobj.Substring(0, 4)
+                                ' than four characters names no kind, and the shape is skipped.
+                                Select Case Mid(addobj, 1, 4)
                                     Case "Grou"
                                         If .HasTable Then
                                             getTableData(shape, addobj)
@@ -82,7 +81,7 @@ Public Class Form1
                                         Select Case addobj.Substring(0, 4)
                                             Case "Grou"
                                                 Dim tmp As String = .GroupItems(index).Name.ToString
-                                                If tmp.Substring(0, 4) = "Text" Or tmp.Substring(0, 4) = "Oval" Or tmp.Substring(0, 4) = "Rect" Or tmp.Substring(0, 4) = "Auto" Then
+                                                If Mid(tmp, 1, 4) = "Text" Or Mid(tmp, 1, 4) = "Oval" Or Mid(tmp, 1, 4) = "Rect" Or Mid(tmp, 1, 4) = "Auto" Then
                                                     str = .GroupItems.Item(index).TextFrame.TextRange.Text
                                                 Else
                                                     str = ""
@@ -384,6 +383,7 @@ Public Class Form1
                     Exit Do
                 End If
             Loop While (Not stringVal Is Nothing)
+            mySR.Close()
 
             If stringVal <> Nothing AndAlso stringVal <> "" AndAlso stringVal.Trim = "# Author : PAN Localization Cambodia" Then
                 Return True
