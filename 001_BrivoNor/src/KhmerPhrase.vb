@@ -134,7 +134,7 @@ Partial Public Class KhmerPhrase
                         If structStringRange.Text = Nothing Then
                             If structStringRange2.Text.Trim.Length > 0 Then
                                 Select Case PType
-                                    Case 1  'Phrase unicode
+                                    Case PhraseType.KhmerUnicode
                                         ' 6016 to 6137 is U+1780 to U+17F9, inside the Khmer
                                         ' Unicode block. AscW of a string reads only its first
                                         ' character, so only the first word has to be Khmer for a
@@ -146,7 +146,7 @@ Partial Public Class KhmerPhrase
                                             structStringRange.Range.StartRange = structStringRange2.Range.StartRange
                                             structStringRange.Range.Endrange = structStringRange2.Range.Endrange
                                         End If
-                                    Case 2  'Phrase ASCII
+                                    Case PhraseType.KhmerASCII
                                         If HSFontList.ContainsKey(structStringRange2.FontName) Then
                                             structStringRange.Text = structStringRange2.Text
                                             structStringRange.FontName = structStringRange2.FontName
@@ -234,11 +234,11 @@ Partial Public Class KhmerPhrase
                         If CheckPhrase(structStringRange, BaseStrRange, PType) Then
                             Dim ChkPhrase As Boolean = False
                             Select Case PType
-                                Case 2  'Phrase ASCII
+                                Case PhraseType.KhmerASCII
                                     ' The first character is checked again by code length: below
                                     ' 1000 for legacy ASCII, four digits for Unicode.
                                     ChkPhrase = CBool(IIf(AscW(structStringRange.Text).ToString.Length < 4, True, False))
-                                Case 1  'Phrase unicode
+                                Case PhraseType.KhmerUnicode
                                     ChkPhrase = CBool(IIf(AscW(structStringRange.Text).ToString.Length = 4, True, False))
                             End Select
                             If ChkPhrase Then
@@ -346,14 +346,14 @@ Partial Public Class KhmerPhrase
                 Case Microsoft.Office.Core.MsoHyperlinkType.msoHyperlinkRange
                     If Hyper.TextToDisplay.Length > 0 Then
                         Select Case PType
-                            Case 1  'Phrase unicode
+                            Case PhraseType.KhmerUnicode
                                 varPhraseText = Hyper.TextToDisplay
                                 varPhraseFontName = Hyper.Range.Font.Name
                                 RaiseEvent PhraseChange()
                                 ' The Unicode case reports every text hyperlink without checking
                                 ' its character codes. The ASCII case requires a mapped font.
                                 If varReplaceText <> Nothing Then Hyper.TextToDisplay = varReplaceText
-                            Case 2  'Phrase ASCII
+                            Case PhraseType.KhmerASCII
                                 If HSFontList.ContainsKey(Hyper.Range.Font.Name) Then
                                     varPhraseText = Hyper.TextToDisplay
                                     varPhraseFontName = Hyper.Range.Font.Name
@@ -391,7 +391,7 @@ Partial Public Class KhmerPhrase
     Private Function CheckPhrase(ByVal strRange As StStringRange, ByVal BaseRange As Range, ByVal PType As PhraseType) As Boolean
         Dim iCharCode As Integer
         Select Case PType
-            Case 2  'Phrase ASCII
+            Case PhraseType.KhmerASCII
                 ' The phrase is complete when its last character is not a legacy glyph character
                 ' (per CheckChar), or when it reaches the end of the scanned range.
                 If (strRange.Text.Trim <> "" AndAlso (Not CheckChar(strRange.Text.Substring(strRange.Text.Length - 1)) Or (strRange.Range.Endrange = BaseRange.Endrange And strRange.Text.Trim <> ""))) Then
@@ -403,7 +403,7 @@ Partial Public Class KhmerPhrase
                         CheckPhrase = True
                     End If
                 End If
-            Case 1  'Phrase unicode
+            Case PhraseType.KhmerUnicode
                 ' The phrase is complete when its last character is non-Khmer (code below 1000),
                 ' or when it reaches the end of the scanned range.
                 If (strRange.Text.Trim <> "" AndAlso (CheckUnicodeChar(strRange.Text.Substring(strRange.Text.Length - 1)) Or (strRange.Range.Endrange = BaseRange.Endrange And strRange.Text.Trim <> ""))) Then
