@@ -9,11 +9,7 @@ Partial Public Class KhmerPhrase
         KhmerASCII = 2
     End Enum
     Private varReplaceText As String
-    ''' <summary>
-    ''' The end position is kept as the text form of an integer written by CStr. EndRng converts it
-    ''' back.
-    ''' </summary>
-    Private varStartRng As Integer, varEndRng As String
+    Private varStartRng As Integer, varEndRng As Integer
     Private varPhraseText As String, varPhraseFontName As String
     Private varwdoc As Microsoft.Office.Interop.Word.Document
     Private HSFontList As Hashtable
@@ -49,7 +45,7 @@ Partial Public Class KhmerPhrase
     End Property
     Public WriteOnly Property ReplaceText(ByVal MyRange As Microsoft.Office.Interop.Word.Range) As String
         Set(ByVal Value As String)
-            MyRange.SetRange(varStartRng, CInt(varEndRng))
+            MyRange.SetRange(varStartRng, varEndRng)
             If MyRange.Text = Nothing Then
             Else
                 varReplaceText = Value
@@ -67,7 +63,7 @@ Partial Public Class KhmerPhrase
     End Property
     Public ReadOnly Property EndRng() As Integer
         Get
-            EndRng = CInt(varEndRng)
+            EndRng = varEndRng
         End Get
     End Property
     Public ReadOnly Property PhraseText() As String
@@ -247,11 +243,11 @@ Partial Public Class KhmerPhrase
                                 ' The end is recomputed from the trimmed length so trailing spaces
                                 ' are not replaced, e.g. start 100 with "abc " gives end 103.
                                 structStringRange.Range.Endrange = structStringRange.Range.StartRange + structStringRange.Text.Trim.Length
-                                varEndRng = CStr(structStringRange.Range.Endrange)
+                                varEndRng = structStringRange.Range.Endrange
                                 varPhraseFontName = structStringRange.FontName
                                 RaiseEvent PhraseChange()
                                 If varReplaceText <> Nothing Then
-                                    wRNG.SetRange(varStartRng, CInt(varEndRng))
+                                    wRNG.SetRange(varStartRng, varEndRng)
                                     If wRNG.Text <> Nothing Then
                                         If OrgType <> "COMMENT" Then wRNG.Select()
                                         wRNG.Text = varReplaceText
