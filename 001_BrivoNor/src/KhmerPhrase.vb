@@ -113,14 +113,11 @@ Partial Public Class KhmerPhrase
                     structStringRange2.FontName = wRNG.Font.Name
                     structStringRange2.FontSize = wRNG.Font.Size
                     If OrgType <> "COMMENT" Then
-                        ' tmpRange refers to the same Range object as Rng and wRNG, so this
-                        ' SetRange also moves wRNG. The SetRange further down puts wRNG back on
-                        ' the current word span before the comment, shape, note and hyperlink
-                        ' checks.
-                        Dim tmpRange = Rng
-                        tmpRange.SetRange(structStringRange2.Range.StartRange, structStringRange2.Range.Endrange)
-                        tmpRange.Select()
-                        tmpRange = Nothing
+                        ' Rng is the same Range object as wRNG, so this SetRange also moves
+                        ' wRNG. The SetRange further down puts wRNG back on the current word span
+                        ' before the comment, shape, note and hyperlink checks.
+                        Rng.SetRange(structStringRange2.Range.StartRange, structStringRange2.Range.Endrange)
+                        Rng.Select()
                     End If
                     Dim FirstChar As Char = wRNG.Words(1).Text.Chars(0)
                     If Not Char.IsControl(FirstChar) Then
@@ -233,9 +230,9 @@ Partial Public Class KhmerPhrase
                                 Case PhraseType.KhmerASCII
                                     ' The first character is checked again by code length: below
                                     ' 1000 for legacy ASCII, four digits for Unicode.
-                                    ChkPhrase = CBool(IIf(AscW(structStringRange.Text).ToString.Length < 4, True, False))
+                                    ChkPhrase = AscW(structStringRange.Text).ToString.Length < 4
                                 Case PhraseType.KhmerUnicode
-                                    ChkPhrase = CBool(IIf(AscW(structStringRange.Text).ToString.Length = 4, True, False))
+                                    ChkPhrase = AscW(structStringRange.Text).ToString.Length = 4
                             End Select
                             If ChkPhrase Then
                                 varPhraseText = structStringRange.Text.Trim
