@@ -121,7 +121,7 @@ Public Class KhWordWrap
             OpenFileDialog2.Filter = "txt files (*.txt)|*.txt"
             If OpenFileDialog2.ShowDialog = Windows.Forms.DialogResult.OK Then
                 tbInputFile.Text = OpenFileDialog2.FileName
-                file = getFileDirectory(OpenFileDialog2.FileName)
+                file = getPathWithoutExtension(OpenFileDialog2.FileName)
                 ' The suggested output sits next to the input, for example
                 ' "C:\docs\story(wrapped).txt".
                 file &= "(wrapped).txt"
@@ -219,10 +219,8 @@ Public Class KhWordWrap
             ' Encoding.Default is the system ANSI code page. A file with a byte order mark is
             ' still decoded by that mark, because this StreamReader constructor detects BOMs.
             Dim encoding As System.Text.Encoding = System.Text.Encoding.Default
-            Dim words As String
             fileReader = New StreamReader(fileName, encoding)
-            words = fileReader.ReadToEnd
-            content = words
+            content = fileReader.ReadToEnd
             sr.Close()
             fileReader.Close()
         Catch ex As Exception When Not File.Exists(fileName)
@@ -258,7 +256,7 @@ Public Class KhWordWrap
     ''' Removes the text after the last dot. For example, "C:\docs\story.txt" becomes
     ''' "C:\docs\story". A name with no dot is returned unchanged.
     ''' </summary>
-    Private Function getFileDirectory(ByVal filename As String) As String
+    Private Function getPathWithoutExtension(ByVal filename As String) As String
         Dim charseparator As Char() = {"."c}
         Dim namesArray As String() = Nothing
         Dim i As Integer
