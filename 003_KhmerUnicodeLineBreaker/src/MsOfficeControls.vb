@@ -96,8 +96,8 @@ Public Class MsOfficeControls
 
     Function AddButtonInToolBar(ByVal BasicToolBarName As String, ByVal btnname As String) As Office.CommandBarButton
         Dim oButton As Office.CommandBarButton
-        ' Type 1 is msoControlButton, and the last argument makes the button temporary.
-        oButton = ObjApp.CommandBars(BasicToolBarName).Controls.Add(1, , , , True)
+        ' The last argument makes the button temporary.
+        oButton = ObjApp.CommandBars(BasicToolBarName).Controls.Add(Office.MsoControlType.msoControlButton, , , , True)
         oButton.Caption = btnname
         oButton.Tag = oButton.Caption
         oButton.Style = Office.MsoButtonStyle.msoButtonCaption
@@ -108,7 +108,7 @@ Public Class MsOfficeControls
 
     Function AddButtonInToolBar(ByVal BasicToolBarName As String, ByVal btnname As String, ByVal Action As String) As Office.CommandBarButton
         Dim oButton As Office.CommandBarButton
-        oButton = ObjApp.CommandBars(BasicToolBarName).Controls.Add(1, , , , True)
+        oButton = ObjApp.CommandBars(BasicToolBarName).Controls.Add(Office.MsoControlType.msoControlButton, , , , True)
         oButton.Caption = btnname
         oButton.Tag = oButton.Caption
         oButton.Style = Office.MsoButtonStyle.msoButtonCaption
