@@ -53,7 +53,6 @@ Public Class Form1
                                     Case "Grou"
                                         If .HasTable Then
                                             getTableData(shape, addobj)
-                                            Dim str As String = ""
                                             IntLenofSent = 0
                                             ' Table cells are rewritten by getTableData, and the
                                             ' count of zero makes the loop after the label do
@@ -69,7 +68,6 @@ Public Class Form1
                                             IntLenofSent = .TextFrame.TextRange.Sentences.Count
                                         End If
                                     Case Else
-                                        Dim str As String = ""
                                         IntLenofSent = 0
                                 End Select
                             jump:
@@ -260,7 +258,6 @@ Public Class Form1
     Function ClearZeroSpace(ByRef str As String) As String
         Try
             Dim tmpStr As String
-            Dim result As String
             If str <> "" Then
                 ' When the text holds no mark, it is returned unchanged. Otherwise the pieces are
                 ' joined, so "ab", mark, "cd" becomes "abcd".
@@ -274,8 +271,7 @@ Public Class Form1
                     Return str
                 End If
             End If
-            result = tmpStr
-            Return result
+            Return tmpStr
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
