@@ -43,16 +43,16 @@ Public Class Form1
                     If slide.Shapes.Count > 0 Then
                         For Each shape In slide.Shapes
                             Dim IntLenofSent As Integer
-                            Dim addobj As String
+                            Dim shapeName As String
                             With shape
-                                addobj = .Name.ToString
+                                shapeName = .Name.ToString
                                 ' The shape kind is taken from the first four letters of its name,
                                 ' so a renamed shape is routed by its new name. A name shorter
                                 ' than four characters names no kind, and the shape is skipped.
-                                Select Case Mid(addobj, 1, 4)
+                                Select Case Mid(shapeName, 1, 4)
                                     Case "Grou"
                                         If .HasTable Then
-                                            getTableData(shape, addobj)
+                                            getTableData(shape, shapeName)
                                             IntLenofSent = 0
                                             ' Table cells are rewritten by getTableData, and the
                                             ' count of zero makes the loop after the label do
@@ -76,7 +76,7 @@ Public Class Form1
                                     shape.Select()
                                     For index As Integer = 1 To IntLenofSent
                                         Dim str As String = ""
-                                        Select Case addobj.Substring(0, 4)
+                                        Select Case shapeName.Substring(0, 4)
                                             Case "Grou"
                                                 Dim tmp As String = .GroupItems(index).Name.ToString
                                                 If Mid(tmp, 1, 4) = "Text" Or Mid(tmp, 1, 4) = "Oval" Or Mid(tmp, 1, 4) = "Rect" Or Mid(tmp, 1, 4) = "Auto" Then
@@ -93,7 +93,7 @@ Public Class Form1
                                             ' Marks left by an earlier run are stripped before
                                             ' segmenting, so running the tool again on the same
                                             ' slides does not stack extra marks.
-                                            generateWordWrap(shape, ClearZeroSpace(str), addobj, index)
+                                            generateWordWrap(shape, ClearZeroSpace(str), shapeName, index)
                                         End If
                                         str = ""
                                     Next
@@ -121,66 +121,66 @@ Public Class Form1
     ' Arguments : 
     '        shape (PowerPoint.Shape) : PPT Shape
     '        str (String) : Text of each sentence or each cell of a table
-    '        add (String) : Text's shape name
+    '        shapeName (String) : Text's shape name
     '        index (Integer) : Index of a sentence or a cell
     '        IndexofRow (Integer) : Index of a row
     '        IndexofColumn (Integer) : Index of a column
     'Function Return : None
     '=====================================================================================================================
-    Private Sub generateWordWrap(ByVal shape As PowerPoint.Shape, ByVal str As String, ByVal add As String, Optional ByVal index As Integer = 0, Optional ByRef IndexofRow As Integer = 1, Optional ByRef IndexofColumn As Integer = 1, Optional ByVal HasTable As Boolean = False)
+    Private Sub generateWordWrap(ByVal shape As PowerPoint.Shape, ByVal str As String, ByVal shapeName As String, Optional ByVal index As Integer = 0, Optional ByRef IndexofRow As Integer = 1, Optional ByRef IndexofColumn As Integer = 1, Optional ByVal HasTable As Boolean = False)
         Try
             Dim newstr As String = ""
-            Dim objColSentences As Collection
-            objColSentences = worddetector.getBestSegmentation(str, KhDictionary.Word700, SEG_METHOD.Default)
-            For sentOffset As Integer = 1 To objColSentences.Count
-                Dim wordSeg As SegWord = CType(objColSentences(sentOffset), SegWord)
+            Dim objColWords As Collection
+            objColWords = worddetector.getBestSegmentation(str, KhDictionary.Word700, SEG_METHOD.Default)
+            For wordOffset As Integer = 1 To objColWords.Count
+                Dim wordSeg As SegWord = CType(objColWords(wordOffset), SegWord)
                 Dim word As String = wordSeg.Word
                 ' When the next segment is a space, one of the listed punctuation marks or vbCr,
                 ' it is glued to the current word with no break mark between them, and the loop
                 ' skips it. For example, the segments "X", ",", "Y" give "X," then "Y" plus a
                 ' mark.
-                If (sentOffset < objColSentences.Count) Then
-                    wordSeg = CType(objColSentences(sentOffset + 1), SegWord)
-                    Dim word1 As String = wordSeg.Word
-                    If (word1 = " ") Then
+                If (wordOffset < objColWords.Count) Then
+                    wordSeg = CType(objColWords(wordOffset + 1), SegWord)
+                    Dim nextWord As String = wordSeg.Word
+                    If (nextWord = " ") Then
                         newstr = newstr & word & " "
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = ":") Then
+                    ElseIf (nextWord = ":") Then
                         newstr = newstr & word & ":"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = ";") Then
+                    ElseIf (nextWord = ";") Then
                         newstr = newstr & word & ";"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = "'") Then
+                    ElseIf (nextWord = "'") Then
                         newstr = newstr & word & "'"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = "\") Then
+                    ElseIf (nextWord = "\") Then
                         newstr = newstr & word & "\"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = ",") Then
+                    ElseIf (nextWord = ",") Then
                         newstr = newstr & word & ","
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = ".") Then
+                    ElseIf (nextWord = ".") Then
                         newstr = newstr & word & "."
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = "?") Then
+                    ElseIf (nextWord = "?") Then
                         newstr = newstr & word & "?"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = "!") Then
+                    ElseIf (nextWord = "!") Then
                         newstr = newstr & word & "!"
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
-                    ElseIf (word1 = vbCr) Then
+                    ElseIf (nextWord = vbCr) Then
                         newstr = newstr & word & vbCr
-                        sentOffset = sentOffset + 1
+                        wordOffset = wordOffset + 1
                         Continue For
                     End If
                 End If
@@ -193,7 +193,7 @@ Public Class Form1
             Next
 
             With shape
-                Select Case add.Substring(0, 4)
+                Select Case shapeName.Substring(0, 4)
                     Case "Grou"
                         If HasTable Then
                             ' A break mark after the last word is dropped; a final ".", "?" or
@@ -220,10 +220,10 @@ Public Class Form1
     ' Purpose : To pickup the data of the table from PowerPoint
     ' Arguments : 
     '        shape (PowerPoint.Shape) : PPT Shape
-    '        add (String) : Table's shape name
+    '        shapeName (String) : Table's shape name
     'Function Return : None
     '=====================================================================================================================
-    Private Sub getTableData(ByVal shape As PowerPoint.Shape, ByVal add As String)
+    Private Sub getTableData(ByVal shape As PowerPoint.Shape, ByVal shapeName As String)
         Try
             Dim str As String
             Dim col, row, subrow As Integer
@@ -236,7 +236,7 @@ Public Class Form1
                             For subrow = 1 To .Table.Cell(row, col).Shape.TextFrame.TextRange.Sentences.Count
                                 str = .Table.Cell(row, col).Shape.TextFrame.TextRange.Sentences.Item(subrow).Text
                                 If Not str = "" Then
-                                    generateWordWrap(shape, ClearZeroSpace(str), add, subrow, row, col, True)
+                                    generateWordWrap(shape, ClearZeroSpace(str), shapeName, subrow, row, col, True)
                                 End If
                             Next
                         End If
