@@ -225,7 +225,6 @@ Public Class Form1
         Dim strSentBreak As String = ""
         Dim i As Integer
         Dim w As SegWord
-        Dim s As String
         Dim c As Char
         Try
             result = khmerworddetector.getBestSegmentation(WordString, KhDictionary.KHOrigin, SEG_METHOD.NORMAL)
@@ -269,8 +268,7 @@ Public Class Form1
 
             Next
 
-            s = strSentBreak
-            Return s
+            Return strSentBreak
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
